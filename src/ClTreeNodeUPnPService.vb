@@ -1,0 +1,275 @@
+Imports System.Windows.Forms
+Imports System.Net.Sockets
+Imports UPNPLib
+Imports System.Xml
+
+''' <summary>
+''' Tree node for one service of a device; GetFile adds one child node per action, and each action
+''' node gets one child per argument.
+''' </summary>
+Public Class ClTreeNodeUPnPService
+    Inherits ClTreeNodeUPnP
+
+#Region "Membres"
+    Public MyService As UPnPService
+#End Region
+
+    ''' <summary>
+    ''' BuildDisplayString must run before ToolTipText is assigned, because the tooltip takes
+    ''' MyDisplayString as it stands at that moment.
+    ''' </summary>
+    Public Sub New(ByRef vService As UPnPService)
+        MyBase.New()
+
+        MyService = vService
+
+        ' Construction de la chaine d'affichage
+        BuildDisplayString()
+
+        Me.ToolTipText = MyDisplayString
+        Me.Text = MyService.ServiceTypeIdentifier
+    End Sub
+
+    ''' <summary>
+    ''' vNServ.XmlDoc must already hold the device description. Nodes are added without clearing
+    ''' existing ones, so each call appends another full set of actions.
+    ''' </summary>
+    Public Sub GetFile(ByVal vNServ As ClTreeNodeUPnPDevice)
+        Dim XmlNode As XmlNode
+        Dim XmlNoeudService As XmlNode
+
+        ' Recherche du Noeud dans l'arbre (UDN)
+        Dim XmlNodeList = vNServ.XmlDoc.ChildNodes
+        ' The UDN element's parent is the device element, so the serviceID search below is limited
+        ' to this device's element and what it contains.
+        XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "UDN", vNServ.MyDevice.UniqueDeviceName)
+
+        ' Remontée d'un cran
+        XmlNoeudService = XmlNode.ParentNode
+
+        '-----------------------------------------------------------------------
+        ' URLBase
+        '-----------------------------------------------------------------------
+        Dim vURLBase As String
+        vURLBase = vNServ.descDocURL
+        Dim Pos As Int32
+        For NumBarre As Integer = 0 To 2 Step 1
+            Pos = vURLBase.IndexOf("/", Pos + 1)
+        Next
+        vURLBase = vURLBase.Substring(0, Pos)
+        '-----------------------------------------------------------------------
+
+        '-----------------------------------------------------------------------
+        'URL Service file
+        '-----------------------------------------------------------------------
+        Dim StrRel As String
+        Dim vUrlFile As String
+
+        ' Recherche du service
+        XmlNodeList = XmlNoeudService.ChildNodes
+        ' The match is the serviceId element itself, so its parent is the service element holding
+        ' SCPDURL.
+        XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "serviceID", MyService.Id)
+
+        ' Remontée d'un cran 
+        XmlNoeudService = XmlNode.ParentNode
+
+        ' Recherche du lien relatif
+        XmlNodeList = XmlNoeudService.ChildNodes
+        StrRel = RechercherValeurNoeud(XmlNodeList, "SCPDURL")
+
+        If vURLBase(vURLBase.Length - 1) = "/" Or StrRel(0) = "/" Then
+            vUrlFile = vURLBase & StrRel
+        Else
+            vUrlFile = vURLBase & "/" & StrRel
+        End If
+        '-----------------------------------------------------------------------
+
+        ' URLDownLoad
+        XmlDoc = ClassGetHTTPFile.URLDownLoadToXml(vUrlFile)
+
+        ' Recherche du noeud
+        XmlNodeList = XmlDoc.ChildNodes
+        Dim xListeAction As XmlNode
+        ' Both lookups start from the downloaded document root and take the first match in
+        ' depth-first order.
+        xListeAction = RechercherNoeudArbre(XmlNodeList, "actionList")
+        XmlNodeList = XmlDoc.ChildNodes
+        Dim xStateTable As XmlNode
+        xStateTable = RechercherNoeudArbre(XmlNodeList, "serviceStateTable")
+
+        ' Parcours de la liste
+        For Each itAction As XmlNode In xListeAction.ChildNodes
+            ' Creation de la Node consacrée aux Actions
+            Dim Vdev As New ClTreeNodeUPnPServiceAction
+            ' Nom de l'action
+            XmlNodeList = itAction.ChildNodes
+            Vdev.Text = RechercherValeurNoeud(XmlNodeList, "name")
+            ' Recherche d'une liste de parametres
+            Nodes.Add(Vdev)
+            Dim xArgumentList As XmlNode
+            XmlNodeList = itAction.ChildNodes
+            xArgumentList = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "argumentList")
+            ' S'il y a une liste d'Arguments
+            If xArgumentList IsNot Nothing Then
+                ' Parcours des Arguments
+                For Each itArgument As XmlNode In xArgumentList.ChildNodes
+                    Dim VParam As New ClTreeNodeUPnPServiceActionParametre
+                    Vdev.Nodes.Add(VParam)
+                    ' Nom du parametre
+                    XmlNodeList = itArgument.ChildNodes
+                    VParam.Text = RechercherValeurNoeud(XmlNodeList, "name")
+                    ' Determination du sens du parametre
+                    XmlNodeList = itArgument.ChildNodes
+                    ' The comparison ignores case. Any other value, or a missing direction, gives
+                    ' False.
+                    VParam.SiDirectionIn = (String.Compare(RechercherValeurNoeud(XmlNodeList, "direction"), "in", True) = 0)
+
+                    ' Determination du type de variable
+                    XmlNodeList = itArgument.ChildNodes
+                    Dim vVariable As String = RechercherValeurNoeud(XmlNodeList, "relatedStateVariable")
+                    XmlNodeList = xStateTable.ChildNodes
+                    ' The argument is linked to its state variable by name, ignoring case. The
+                    ' match is the name element, so its parent is the stateVariable.
+                    Dim xServVariable As XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "name", vVariable)
+                    ' Remonté d'un cran
+                    xServVariable = xServVariable.ParentNode
+                    ' Récupération des informations du type
+                    XmlNodeList = xServVariable.ChildNodes
+                    VParam.DataType = RechercherValeurNoeud(XmlNodeList, "dataType")
+                    XmlNodeList = xServVariable.ChildNodes
+                    Dim xListAllowedValues As XmlNode = _
+                        ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "allowedValueList")
+                    If xListAllowedValues IsNot Nothing Then
+                        ' Every child node's text is added in document order, and duplicates are
+                        ' kept.
+                        For Each itAllowedValue As XmlNode In xListAllowedValues
+                            VParam.AllowedValue.Add(itAllowedValue.InnerText)
+                        Next
+                    End If
+                    XmlNodeList = xServVariable.ChildNodes
+                    Dim xDefaultValue As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "defaultValue")
+                    If xDefaultValue IsNot Nothing Then
+                        VParam.DefaultValue = xDefaultValue.InnerText
+                        ' The flag is set whenever the element exists, even if its text is empty.
+                        VParam.IfDefauktValue = True
+                    End If
+                    XmlNodeList = xServVariable.ChildNodes
+                    ' Plage de valeur
+                    Dim xAllowedValueRange As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "allowedValueRange")
+                    If xAllowedValueRange IsNot Nothing Then
+                        XmlNodeList = xAllowedValueRange.ChildNodes
+                        Dim xMini As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "minimum")
+                        If xMini IsNot Nothing Then
+                            VParam.Minimum = xMini.InnerText
+                        End If
+                        XmlNodeList = xAllowedValueRange.ChildNodes
+                        Dim xMaxi As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "maximum")
+                        If xMaxi IsNot Nothing Then
+                            VParam.Maximum = xMaxi.InnerText
+                        End If
+                        ' This is set when the range element exists, even if minimum or maximum is
+                        ' absent; an absent bound stays Nothing. Bounds are kept as text and not
+                        ' parsed.
+                        VParam.IfMinMax = True
+                    End If
+                Next 'For Each itArgument As XmlNode In xArgumentList
+            End If
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Lines are separated by CrLf so the tooltip shows one field per line.
+    ''' </summary>
+    Private Sub BuildDisplayString()
+        MyDisplayString = _
+          "ServiceTypeIdentifier = " & MyService.ServiceTypeIdentifier & ControlChars.CrLf & _
+          "Id = " & MyService.Id & ControlChars.CrLf & _
+          "LastTransportStatus = " & MyService.LastTransportStatus
+    End Sub
+
+    ' Recherche la présence d'un noeud (1er resultat)
+    Public Shared Function RechercherNoeud(ByRef vXmlNodes As XmlNodeList, ByVal vNomNoeud As String) As XmlNode
+
+        ' Parcours de la collection
+        For Each itNode As XmlNode In vXmlNodes
+
+            ' ---------
+            ' Si valeur trouvée
+            ' ---------
+            If String.Compare(itNode.Name, vNomNoeud, True) = 0 Then Return itNode
+
+        Next 'For Each itNode As XmlNode In vXmlNodeList
+
+        ' Rien trouvé
+        Return Nothing
+    End Function
+
+    ' Recherche la valeur d'un noeud (1er resultat)
+    Public Shared Function RechercherValeurNoeud(ByRef vXmlNodes As XmlNodeList, ByVal vNomNoeud As String) As String
+
+        ' Parcours de la collection
+        For Each itNode As XmlNode In vXmlNodes
+
+            ' ---------
+            ' Si valeur trouvée
+            ' ---------
+            If String.Compare(itNode.Name, vNomNoeud, True) = 0 Then Return itNode.InnerText
+
+        Next 'For Each itNode As XmlNode In vXmlNodeList
+
+        ' Rien trouvé
+        Return Nothing
+    End Function
+
+    ' Recherche un noeud par nom et valeur (1er resultat) dans l'arbre
+    Public Shared Function RechercherNoeudValeurArbre(ByRef vXmlNodes As XmlNodeList, ByVal vNomNoeud As String, ByVal vValeur As String) As XmlNode
+
+        ' Parcours de la collection
+        For Each itNode As XmlNode In vXmlNodes
+
+            ' ---------
+            ' Si valeur trouvée
+            ' ---------
+            If String.Compare(itNode.Name, vNomNoeud, True) = 0 And _
+               String.Compare(itNode.InnerText, vValeur, True) = 0 Then Return itNode
+
+            ' Tests des noeuds enfant
+            Dim Vnode As XmlNode
+            ' A node is tested before its descendants, so the search is depth-first preorder.
+            Dim XmlNodeList As XmlNodeList = itNode.ChildNodes
+            Vnode = RechercherNoeudValeurArbre(XmlNodeList, vNomNoeud, vValeur)
+            If Vnode IsNot Nothing Then Return Vnode
+
+        Next 'For Each itNode As XmlNode In vXmlNodeList
+
+        ' Rien trouvé
+        Return Nothing
+    End Function
+
+    ' Recherche un noeud (1er resultat) dans l'arbre
+    Public Shared Function RechercherNoeudArbre(ByRef vXmlNodes As XmlNodeList, ByVal vNomNoeud As String) As XmlNode
+
+        ' Parcours de la collection
+        For Each itNode As XmlNode In vXmlNodes
+
+            ' ---------
+            ' Si valeur trouvée
+            ' ---------
+            If String.Compare(itNode.Name, vNomNoeud, True) = 0 Then Return itNode
+
+            ' Tests des noeuds enfant
+            Dim Vnode As XmlNode
+            ' Searches depth-first preorder, matching the name while ignoring case.
+            Dim XmlNodeList As XmlNodeList = itNode.ChildNodes
+            Vnode = RechercherNoeudArbre(XmlNodeList, vNomNoeud)
+            If Vnode IsNot Nothing Then Return Vnode
+
+        Next 'For Each itNode As XmlNode In vXmlNodeList
+
+        ' Rien trouvé
+        Return Nothing
+    End Function
+
+End Class
