@@ -161,7 +161,7 @@ Public Class FrmGetInParameter
                 Return Convert.ToSingle(strVal)
             Case "r8", "number"
                 Return Convert.ToDouble(strVal)
-            Case "date", "dateTime", "time"
+            Case "date", "datetime", "time"
                 Return Convert.ToDateTime(strVal)
             Case "string"
                 Return strVal
