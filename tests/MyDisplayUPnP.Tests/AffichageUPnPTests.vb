@@ -29,6 +29,20 @@ Public Class AffichageUPnPTests
         Return Courant
     End Function
 
+    ''' <summary>
+    ''' Answers the dialog of Browse with these in values, then OK.
+    ''' </summary>
+    Private Shared Function RéponseBrowse(vObjectID As String, vBrowseFlag As String, vRequestedCount As String) As Action(Of FrmGetInParameter)
+        Return Sub(Dialogue)
+                   Dialogue.TlpParametres.Controls("TxbObjectID").Text = vObjectID
+                   Dialogue.TlpParametres.Controls("CbxBrowseFlag").Text = vBrowseFlag
+                   Dialogue.TlpParametres.Controls("TxbFilter").Text = "*"
+                   Dialogue.TlpParametres.Controls("TxbStartingIndex").Text = "0"
+                   Dialogue.TlpParametres.Controls("TxbRequestedCount").Text = vRequestedCount
+                   Dialogue.BtnOK.PerformClick()
+               End Sub
+    End Function
+
     Private Const ContentDirectory As String = "urn:schemas-upnp-org:service:ContentDirectory:1"
 
     <Fact>
@@ -78,15 +92,7 @@ Public Class AffichageUPnPTests
         AvecArbre(
             Sub(Fenêtre, Panneau)
                 Using Réponses As New RéponsesAuxFenêtres
-                    Réponses.Dialogue =
-                        Sub(Dialogue)
-                            Dialogue.TlpParametres.Controls("TxbObjectID").Text = "0"
-                            Dialogue.TlpParametres.Controls("CbxBrowseFlag").Text = "BrowseDirectChildren"
-                            Dialogue.TlpParametres.Controls("TxbFilter").Text = "*"
-                            Dialogue.TlpParametres.Controls("TxbStartingIndex").Text = "0"
-                            Dialogue.TlpParametres.Controls("TxbRequestedCount").Text = "0"
-                            Dialogue.BtnOK.PerformClick()
-                        End Sub
+                    Réponses.Dialogue = RéponseBrowse("0", "BrowseDirectChildren", "0")
                     ' A right click selects the action that the menu runs.
                     Dim Browse As TreeNode = Noeud(Panneau, ContentDirectory, "Browse")
                     Browse.EnsureVisible()
@@ -121,14 +127,7 @@ Public Class AffichageUPnPTests
                     Panneau.ExécuterLactionToolStripMenuItem.PerformClick()
                     Assert.Equal({"Vous devez sélectionner un noeud d'action"}, Réponses.Messages)
 
-                    Réponses.Dialogue =
-                        Sub(Dialogue)
-                            Dialogue.TlpParametres.Controls("TxbObjectID").Text = "inexistant"
-                            Dialogue.TlpParametres.Controls("CbxBrowseFlag").Text = "BrowseMetadata"
-                            Dialogue.TlpParametres.Controls("TxbStartingIndex").Text = "0"
-                            Dialogue.TlpParametres.Controls("TxbRequestedCount").Text = "1"
-                            Dialogue.BtnOK.PerformClick()
-                        End Sub
+                    Réponses.Dialogue = RéponseBrowse("inexistant", "BrowseMetadata", "1")
                     Panneau.TvwUPnP.SelectedNode = Noeud(Panneau, ContentDirectory, "Browse")
                     Panneau.ExécuterLactionToolStripMenuItem.PerformClick()
                     Assert.True(Attendre(Function() Réponses.Messages.Count = 2))
