@@ -108,8 +108,11 @@ Public Class AffichageUPnPTests
                     ' The in values typed are kept for the next time.
                     Assert.Equal("BrowseDirectChildren", CType(Browse.Nodes(1), ClTreeNodeUPnPServiceActionParametre).Value)
 
-                    ' An action without in values runs at once, with no dialog to answer.
-                    Réponses.Dialogue = Sub(Dialogue) Dialogue.BtnAnnuler.PerformClick()
+                    ' An action without in values runs at once, with no dialog to answer: its dialog,
+                    ' if still seen, has closed itself with OK, and a dialog left open is cancelled.
+                    Réponses.Dialogue = Sub(Dialogue)
+                                            If Dialogue.DialogResult = DialogResult.None Then Dialogue.BtnAnnuler.PerformClick()
+                                        End Sub
                     Panneau.TvwUPnP.SelectedNode = Noeud(Panneau, ContentDirectory, "GetSearchCapabilities")
                     Panneau.ExécuterLactionToolStripMenuItem.PerformClick()
                     Assert.True(Attendre(Function() Panneau.RtbDisplayCarUPnP.Text.StartsWith("Paramètres de retour de l'action GetSearchCapabilities")))
