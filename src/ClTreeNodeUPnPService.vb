@@ -50,13 +50,9 @@ Public Class ClTreeNodeUPnPService
         '-----------------------------------------------------------------------
         ' URLBase
         '-----------------------------------------------------------------------
+        ' A relative SCPDURL is read against the description's own URL, as a browser reads a link.
         Dim vURLBase As String
         vURLBase = vNServ.descDocURL
-        Dim Pos As Int32
-        For NumBarre As Integer = 0 To 2 Step 1
-            Pos = vURLBase.IndexOf("/", Pos + 1)
-        Next
-        vURLBase = vURLBase.Substring(0, Pos)
         '-----------------------------------------------------------------------
 
         '-----------------------------------------------------------------------
@@ -78,11 +74,7 @@ Public Class ClTreeNodeUPnPService
         XmlNodeList = XmlNoeudService.ChildNodes
         StrRel = RechercherValeurNoeud(XmlNodeList, "SCPDURL")
 
-        If vURLBase(vURLBase.Length - 1) = "/" Or StrRel(0) = "/" Then
-            vUrlFile = vURLBase & StrRel
-        Else
-            vUrlFile = vURLBase & "/" & StrRel
-        End If
+        vUrlFile = New Uri(New Uri(vURLBase), StrRel).AbsoluteUri
         '-----------------------------------------------------------------------
 
         ' URLDownLoad
@@ -97,6 +89,9 @@ Public Class ClTreeNodeUPnPService
         XmlNodeList = XmlDoc.ChildNodes
         Dim xStateTable As XmlNode
         xStateTable = RechercherNoeudArbre(XmlNodeList, "serviceStateTable")
+
+        ' A service may have no actions, and then no actionList.
+        If xListeAction Is Nothing Then Exit Sub
 
         ' Parcours de la liste
         For Each itAction As XmlNode In xListeAction.ChildNodes

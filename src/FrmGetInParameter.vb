@@ -150,7 +150,7 @@ Public Class FrmGetInParameter
             Case "ui4"
                 Return Convert.ToUInt32(strVal)
             Case "i1"
-                Return Convert.ToChar(strVal)
+                Return Convert.ToSByte(strVal)
             Case "i2"
                 Return Convert.ToInt16(strVal)
             Case "i4"

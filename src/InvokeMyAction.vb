@@ -31,8 +31,9 @@ Public Class InvokeMyAction
         Try
             MyResult = MyService.InvokeAction(Action, ParamIn, ParamOut)
             MyCtrl.Invoke(New MySubDelegateEventInvokeMyAction(AddressOf MyCtrl.RaiseEventArgsFinInvokeAction), New Object() {Me})
-        Catch ex As System.Runtime.InteropServices.COMException
-            ' A COM failure only shows a message, and no completion is raised for that call.
+        Catch ex As System.Exception
+            ' A failure only shows a message, and no completion is raised for that call; the
+            ' worker thread that called this goes on with the next request.
             System.Windows.Forms.MessageBox.Show(My.Resources.ErrorInvokeAction & Action & My.Resources.Reason & ex.Message)
         End Try
 

@@ -37,6 +37,10 @@ Partial Public Class UCUPnPDNLA
             ' previous one.
             MyRacine.Nodes.Clear()
             ListNodeBrowse = New List(Of TreeNode)
+            ' The device icons of the previous search go too; the five fixed images stay.
+            Do While TvwDlna.ImageList.Images.Count > IndexImgLTvwDLNA.Musique + 1
+                TvwDlna.ImageList.Images.RemoveAt(TvwDlna.ImageList.Images.Count - 1)
+            Loop
 
             ' FindByType is a synchronous search that blocks the UI thread, which is why the wait
             ' cursor is set before it and restored in Finally.
@@ -60,7 +64,9 @@ Partial Public Class UCUPnPDNLA
                     If MyTreeNodeDevice.localIconFileName <> String.Empty Then
                         ' The device icon is appended after the five fixed images, so its index is
                         ' Count - 1 and the enum indices stay valid.
-                        TvwDlna.ImageList.Images.Add(New Bitmap(MyTreeNodeDevice.localIconFileName))
+                        Using Icone As New Bitmap(MyTreeNodeDevice.localIconFileName)
+                            TvwDlna.ImageList.Images.Add(New Bitmap(Icone))
+                        End Using
                         SurNodeDLNA.ImageIndex = TvwDlna.ImageList.Images.Count - 1
                         SurNodeDLNA.SelectedImageIndex = SurNodeDLNA.ImageIndex
                     Else
@@ -119,7 +125,7 @@ Partial Public Class UCUPnPDNLA
         Try
             ' The slots are ObjectID, BrowseFlag, Filter, StartingIndex, RequestedCount and
             ' SortCriteria.
-            Dim ParamIn(6) As Object
+            Dim ParamIn(5) As Object
             Dim ParamOut As Object() = Nothing
 
             ParamIn(0) = vId
@@ -167,7 +173,8 @@ Partial Public Class UCUPnPDNLA
 
                 docXmlNode.LoadXml(ParamOut(0))
                 ' ChildNodes(0) must be the DIDL-Lite element. Only container and item elements
-                ' become nodes.
+                ' become nodes, and they replace the children of an earlier browse.
+                nodeParent.Nodes.Clear()
                 For Each noeud As XmlNode In docXmlNode.ChildNodes(0).ChildNodes
                     Select Case noeud.Name
                         Case "container"
@@ -193,17 +200,17 @@ Partial Public Class UCUPnPDNLA
     End Sub
 
     ''' <summary>
-    ''' Browses the item with the "res" filter and a count of 1, then hands each returned item
-    ''' element to GetUrl.
+    ''' Browses the item's own metadata with the "res" filter and a count of 1, then hands each
+    ''' returned item element to GetUrl.
     ''' </summary>
     Public Sub GetUrlItem(vId As String, nodeParent As ClTreeNodeDLNAItem, vFiltre As String)
 
         Try
-            Dim ParamIn(6) As Object
+            Dim ParamIn(5) As Object
             Dim ParamOut As Object() = Nothing
 
             ParamIn(0) = vId
-            ParamIn(1) = "BrowseDirectChildren"
+            ParamIn(1) = "BrowseMetadata"
             ParamIn(2) = vFiltre
             ParamIn(3) = Convert.ToInt32(0)
             ParamIn(4) = Convert.ToInt32(1)

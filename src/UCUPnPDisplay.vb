@@ -85,8 +85,9 @@ Public Class UCUPnPDisplay
                 End If
             End While
         Catch Except As Exception
-            ' Any exception ends this thread. Later Set calls then run nothing, and the menu
-            ' cannot restart it because MyThread stays set.
+            ' A failed search ends this thread. Later Set calls then run nothing, and the menu
+            ' cannot restart it because MyThread stays set. An action's failure is shown by
+            ' InvokeAction and does not reach here.
             MessageBox.Show(Except.Message)
         End Try
     End Sub
@@ -106,7 +107,9 @@ Public Class UCUPnPDisplay
                 Dim ClTreeNodeUPnPDevicenode As ClTreeNodeUPnPDevice = CType(Noeud, ClTreeNodeUPnPDevice)
                 If ClTreeNodeUPnPDevicenode.localIconFileName <> "" Then
                     'Icon Specific for this Node taken into account in the Form
-                    TvwUPnP.ImageList.Images.Add(New Bitmap(ClTreeNodeUPnPDevicenode.localIconFileName))
+                    Using Icone As New Bitmap(ClTreeNodeUPnPDevicenode.localIconFileName)
+                        TvwUPnP.ImageList.Images.Add(New Bitmap(Icone))
+                    End Using
                     ' Device icons are appended after the five fixed images, so a device's icon
                     ' index is always 5 or higher.
                     ClTreeNodeUPnPDevicenode.ImageIndex = TvwUPnP.ImageList.Images.Count - 1

@@ -54,8 +54,11 @@ Public Class DLNATests
             Sub(Panneau)
                 Dim Dossiers As TreeNode = Enfant(Panneau.TvwDlna.Nodes(0), "Browse Folders")
                 Assert.Empty(Dossiers.Nodes)
-                Cliquer(Dossiers, True)
-                Assert.Equal({"Musique", "Photo", "Video"}, Dossiers.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+                ' A second double click shows the same children again, each once.
+                For Clic As Integer = 1 To 2
+                    Cliquer(Dossiers, True)
+                    Assert.Equal({"Musique", "Photo", "Video"}, Dossiers.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+                Next
             End Sub)
     End Sub
 
@@ -72,6 +75,13 @@ Public Class DLNATests
                     Assert.Equal(Item.Url, Panneau.AxWindowsMediaPlayer1.URL)
                     Assert.Equal("Lecture : " & Item.Url, Panneau.AxWindowsMediaPlayer1.Text)
                 Next
+                ' An item listed without its res is asked for it, then played.
+                Dim Photo As ClTreeNodeDLNAItem = CType(Enfant(Dossiers, "Photo"), ClTreeNodeDLNAItem)
+                Dim Adresse As String = Photo.Url
+                Photo.Url = Nothing
+                Cliquer(Photo, True)
+                Assert.Equal(Adresse, Photo.Url)
+                Assert.Equal(Adresse, Panneau.AxWindowsMediaPlayer1.URL)
             End Sub)
     End Sub
 

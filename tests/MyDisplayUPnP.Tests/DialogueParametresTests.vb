@@ -15,12 +15,12 @@ Public Class DialogueParametresTests
         Choix.IfDefauktValue = True
         Choix.DefaultValue = "B"
         Dim Action As New ClTreeNodeUPnPServiceAction With {.Text = "Essai"}
-        Action.Nodes.AddRange({Nombre, Paramètre("Quand", "dateTime"), Paramètre("Actif", "boolean"), Choix, Paramètre("Sortie", "string", False)})
+        Action.Nodes.AddRange({Nombre, Paramètre("Décalage", "i1"), Paramètre("Quand", "dateTime"), Paramètre("Actif", "boolean"), Choix, Paramètre("Sortie", "string", False)})
 
         Using Dialogue As New FrmGetInParameter With {.NodeAction = Action}
             Dialogue.Show()
             Dim Saisie As Control.ControlCollection = Dialogue.TlpParametres.Controls
-            Assert.Equal({"LblNombre", "TxbNombre", "LblQuand", "TxbQuand", "LblActif", "CbxActif", "LblChoix", "CbxChoix"},
+            Assert.Equal({"LblNombre", "TxbNombre", "LblDécalage", "TxbDécalage", "LblQuand", "TxbQuand", "LblActif", "CbxActif", "LblChoix", "CbxChoix"},
                          Saisie.Cast(Of Control).Select(Function(c) c.Name))
             ' A list of allowed values opens on the default value; a boolean is a list too.
             Assert.Equal({"A", "B"}, CType(Saisie("CbxChoix"), ComboBox).Items.Cast(Of String))
@@ -37,13 +37,15 @@ Public Class DialogueParametresTests
                 Assert.False(Dialogue.BtnOK.Enabled)
             Next
             Saisie("TxbNombre").Text = "7"
+            ' A signed byte may be negative.
+            Saisie("TxbDécalage").Text = "-5"
             Assert.Equal(Color.White, Saisie("TxbNombre").BackColor)
             Assert.True(Dialogue.BtnOK.Enabled)
             Saisie("CbxActif").Text = "true"
 
             Dialogue.BtnOK.PerformClick()
             Assert.Equal(DialogResult.OK, Dialogue.DialogResult)
-            Assert.Equal(New Object() {7UI, New Date(2026, 12, 14, 10, 30, 0), True, "B"}, CType(Dialogue.TabParametre, Object()))
+            Assert.Equal(New Object() {7UI, CSByte(-5), New Date(2026, 12, 14, 10, 30, 0), True, "B"}, CType(Dialogue.TabParametre, Object()))
         End Using
     End Sub
 

@@ -3,12 +3,13 @@ Imports System.Xml
 
 Public Class LectureServiceTests
 
+    Private Shared ReadOnly Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Donnees")
+
     ''' <summary>
-    ''' GetFile reads each argument of the SCPD that the device's description names for the
-    ''' service: here the ContentDirectory of the MediaServer, described anew to name Essai.xml.
+    ''' GetFile on the ContentDirectory of the MediaServer, described anew at vDescDocURL to name
+    ''' vSCPDURL as its SCPD.
     ''' </summary>
-    <Fact>
-    Public Sub GetFileLitLeSensLeTypeLesValeursPermisesLeDefautEtLaPlageDeChaqueArgument()
+    Private Shared Function Lire(vDescDocURL As String, vSCPDURL As String) As ClTreeNodeUPnPService
         Dim Racine As New ClTreeNodeUPnP
         ClTreeNodeUPnP.BuildDevice(New UPNPLib.UPnPDeviceFinder().FindByType("upnp:rootdevice", 0), Racine.Nodes)
         Dim Appareil As ClTreeNodeUPnPDevice = CType(Racine.Nodes(0), ClTreeNodeUPnPDevice)
@@ -16,10 +17,19 @@ Public Class LectureServiceTests
         Appareil.XmlDoc = New XmlDocument
         Appareil.XmlDoc.LoadXml("<root xmlns=""urn:schemas-upnp-org:device-1-0""><device><UDN>" & Appareil.MyDevice.UniqueDeviceName &
             "</UDN><serviceList><service><serviceId>" & Service.MyService.Id & "</serviceId><SCPDURL>" &
-            Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Donnees", "Essai.xml") & "</SCPDURL></service></serviceList></device></root>")
-        Appareil.descDocURL = "file:///description.xml"
-
+            vSCPDURL & "</SCPDURL></service></serviceList></device></root>")
+        Appareil.descDocURL = vDescDocURL
         Service.GetFile(Appareil)
+        Return Service
+    End Function
+
+    ''' <summary>
+    ''' GetFile reads each argument of the SCPD that the device's description names for the
+    ''' service.
+    ''' </summary>
+    <Fact>
+    Public Sub GetFileLitLeSensLeTypeLesValeursPermisesLeDefautEtLaPlageDeChaqueArgument()
+        Dim Service As ClTreeNodeUPnPService = Lire("file:///description.xml", Path.Combine(Donnees, "Essai.xml"))
 
         Assert.Equal({"Essai", "SansArgument"}, Service.Nodes.Cast(Of TreeNode).Select(Function(a) a.Text))
         Assert.Empty(Service.Nodes(1).Nodes)
@@ -34,6 +44,19 @@ Public Class LectureServiceTests
         Assert.Equal({True, False, True}, Arguments.Select(Function(a) a.IfMinMax))
         Assert.Equal({"1", Nothing, Nothing}, Arguments.Select(Function(a) a.Minimum))
         Assert.Equal({"10", Nothing, "2030-01-01"}, Arguments.Select(Function(a) a.Maximum))
+    End Sub
+
+    ''' <summary>
+    ''' A SCPDURL relative to the description's folder, or a whole URL, is read where it points; a
+    ''' service without actions has no action node.
+    ''' </summary>
+    <Fact>
+    Public Sub GetFileSuitUnLienRelatifAuDossierOuUneURLEntiereEtAdmetUnServiceSansAction()
+        Dim Description As String = New Uri(Path.Combine(Donnees, "description.xml")).AbsoluteUri
+        For Each Lien As String In {"Essai.xml", New Uri(Path.Combine(Donnees, "Essai.xml")).AbsoluteUri}
+            Assert.Equal({"Essai", "SansArgument"}, Lire(Description, Lien).Nodes.Cast(Of TreeNode).Select(Function(a) a.Text))
+        Next
+        Assert.Empty(Lire(Description, "SansAction.xml").Nodes)
     End Sub
 
 End Class
