@@ -4,14 +4,17 @@ Imports System.Xml
 Public Class LectureServiceTests
 
     Private Shared ReadOnly Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Donnees")
+    ''' <summary>
+    ''' The devices found, searched once for all the cases.
+    ''' </summary>
+    Private Shared ReadOnly Racine As New ClTreeNodeUPnP
 
     ''' <summary>
     ''' GetFile on the ContentDirectory of the MediaServer, described anew at vDescDocURL to name
     ''' vSCPDURL as its SCPD.
     ''' </summary>
     Private Shared Function Lire(vDescDocURL As String, vSCPDURL As String) As ClTreeNodeUPnPService
-        Dim Racine As New ClTreeNodeUPnP
-        ClTreeNodeUPnP.BuildDevice(New UPNPLib.UPnPDeviceFinder().FindByType("upnp:rootdevice", 0), Racine.Nodes)
+        If Racine.Nodes.Count = 0 Then ClTreeNodeUPnP.BuildDevice(New UPNPLib.UPnPDeviceFinder().FindByType("upnp:rootdevice", 0), Racine.Nodes)
         Dim Appareil As ClTreeNodeUPnPDevice = CType(Racine.Nodes(0), ClTreeNodeUPnPDevice)
         Dim Service As New ClTreeNodeUPnPService(Appareil.MyDevice.Services(0))
         Appareil.XmlDoc = New XmlDocument
