@@ -96,12 +96,12 @@ Public Class ClTreeNodeUPnPService
         ' Parcours de la liste
         For Each itAction As XmlNode In xListeAction.ChildNodes
             ' Creation de la Node consacrée aux Actions
-            Dim Vdev As New ClTreeNodeUPnPServiceAction
+            Dim VAction As New ClTreeNodeUPnPServiceAction
             ' Nom de l'action
             XmlNodeList = itAction.ChildNodes
-            Vdev.Text = RechercherValeurNoeud(XmlNodeList, "name")
+            VAction.Text = RechercherValeurNoeud(XmlNodeList, "name")
             ' Recherche d'une liste de parametres
-            Nodes.Add(Vdev)
+            Nodes.Add(VAction)
             Dim xArgumentList As XmlNode
             XmlNodeList = itAction.ChildNodes
             xArgumentList = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "argumentList")
@@ -110,7 +110,7 @@ Public Class ClTreeNodeUPnPService
                 ' Parcours des Arguments
                 For Each itArgument As XmlNode In xArgumentList.ChildNodes
                     Dim VParam As New ClTreeNodeUPnPServiceActionParametre
-                    Vdev.Nodes.Add(VParam)
+                    VAction.Nodes.Add(VParam)
                     ' Nom du parametre
                     XmlNodeList = itArgument.ChildNodes
                     VParam.Text = RechercherValeurNoeud(XmlNodeList, "name")
@@ -147,7 +147,7 @@ Public Class ClTreeNodeUPnPService
                     If xDefaultValue IsNot Nothing Then
                         VParam.DefaultValue = xDefaultValue.InnerText
                         ' The flag is set whenever the element exists, even if its text is empty.
-                        VParam.IfDefauktValue = True
+                        VParam.IfDefaultValue = True
                     End If
                     XmlNodeList = xServVariable.ChildNodes
                     ' Plage de valeur

@@ -13,7 +13,7 @@ Public Class ClTreeNodeUPnPServiceActionParametre
     Public DataType As String       ' si variable = Ui2, ...
     Public AllowedValue As New List(Of String)
     ''' <summary>
-    ''' Only meaningful when IfDefauktValue is True.
+    ''' Only meaningful when IfDefaultValue is True.
     ''' </summary>
     Public DefaultValue As String
     ''' <summary>
@@ -21,7 +21,7 @@ Public Class ClTreeNodeUPnPServiceActionParametre
     ''' </summary>
     Public Minimum As String
     Public Maximum As String
-    Public IfDefauktValue As Boolean = False
+    Public IfDefaultValue As Boolean = False
     Public IfMinMax As Boolean = False
     Public Value As String
 #End Region

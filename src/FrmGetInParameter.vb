@@ -28,7 +28,7 @@ Public Class FrmGetInParameter
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub FrmGetInParameter_Shown(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmGetInParameter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If NodeAction IsNot Nothing Then
             Text = Text & My.Resources.ForTheAction & NodeAction.Text
             Dim NbParIn As Integer = 0
@@ -90,7 +90,7 @@ Public Class FrmGetInParameter
                         MyCombobox.Dock = DockStyle.Fill
                         MyCombobox.Text = Node.Value
                         ' The default value, when defined, replaces the last value entered.
-                        If Node.IfDefauktValue Then MyCombobox.Text = Node.DefaultValue
+                        If Node.IfDefaultValue Then MyCombobox.Text = Node.DefaultValue
                         ' ListBoxValue holds one control per incoming parameter in node order, and
                         ' BtnOK_Click reads it by that position.
                         ListBoxValue.Add(MyCombobox)
@@ -110,7 +110,7 @@ Public Class FrmGetInParameter
                         MyCombobox.Dock = DockStyle.Fill
                         ListBoxValue.Add(MyCombobox)
                         MyCombobox.Text = Node.Value
-                        If Node.IfDefauktValue Then MyCombobox.Text = Node.DefaultValue
+                        If Node.IfDefaultValue Then MyCombobox.Text = Node.DefaultValue
                         Continue For
                     End If
                     MyTextBox = New TextBox With {
@@ -125,7 +125,7 @@ Public Class FrmGetInParameter
                     AddHandler MyTextBox.TextChanged, AddressOf MyTextBox_Changed
                     ListBoxValue.Add(MyTextBox)
                     MyTextBox.Text = Node.Value
-                    If Node.IfDefauktValue Then MyTextBox.Text = Node.DefaultValue
+                    If Node.IfDefaultValue Then MyTextBox.Text = Node.DefaultValue
                 End If
             Next
             Me.Controls.Add(TlpParametres)
@@ -194,7 +194,7 @@ Public Class FrmGetInParameter
                     ' Par, Min and Max are Objects of the same converted type, so the comparison
                     ' is resolved at run time.
                     If DirectCast(NodeAction.Nodes(Indice), ClTreeNodeUPnPServiceActionParametre).IfMinMax AndAlso (Par < Min Or Par > Max) Then
-                        Throw New System.Exception(My.Resources.MusteHave & DirectCast(NodeAction.Nodes(Indice), ClTreeNodeUPnPServiceActionParametre).Text & My.Resources.Between & Min.ToString & My.Resources._And & Max.ToString)
+                        Throw New System.Exception(My.Resources.MustHave & DirectCast(NodeAction.Nodes(Indice), ClTreeNodeUPnPServiceActionParametre).Text & My.Resources.Between & Min.ToString & My.Resources._And & Max.ToString)
                     End If
 
                     ' Only this control is cleared, so OK stays disabled while any other field is

@@ -3,7 +3,7 @@ Public Class MyDisplayUPnP
 	''' The panels sit inside tab pages, not on the form itself, so the search recurses; panels on
 	''' both tabs get Shown, including the unselected one.
 	''' </summary>
-	Private Sub FrmDisplayUPnP_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+	Private Sub MyDisplayUPnP_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 		For Each ctrl As Control In Controls
 			If TypeOf ctrl Is UCAvecShownEtClose Then DirectCast(ctrl, UCAvecShownEtClose).Shown()
 			AppelShownDansLesControles(ctrl)

@@ -92,7 +92,7 @@ Public Class UCUPnPDisplay
         End Try
     End Sub
 
-    Private Sub FrmDisplayUPnP_FinThread(ByVal sender As Object, ByVal e As EventArgs) Handles Me.FinThread
+    Private Sub UCUPnPDisplay_FinThread(ByVal sender As Object, ByVal e As EventArgs) Handles Me.FinThread
         For Each NodeItem As Object In MyRacine.Nodes
             TvwUPnP.Nodes.Add(NodeItem)
             ParcoursArbre(TvwUPnP.Nodes)
@@ -177,7 +177,7 @@ Public Class UCUPnPDisplay
         MyEvent.Set()
     End Sub
 
-    Private Sub MyDisplayUPnP_FinInvokeAction(sender As Object, e As EventArgsFinInvokeAction) Handles Me.FinInvokeAction
+    Private Sub UCUPnPDisplay_FinInvokeAction(sender As Object, e As EventArgsFinInvokeAction) Handles Me.FinInvokeAction
         Dim NodeAction As ClTreeNodeUPnPServiceAction = e.InvokeMyActionElem.NodeAction
         Dim index As Integer = 0
         RtbDisplayCarUPnP.Text = My.Resources.ResultSettingForAction + NodeAction.Text + ControlChars.CrLf + ControlChars.CrLf

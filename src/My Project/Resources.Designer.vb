@@ -121,9 +121,9 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Il faut pour .
         '''</summary>
-        Friend ReadOnly Property MusteHave() As String
+        Friend ReadOnly Property MustHave() As String
             Get
-                Return ResourceManager.GetString("MusteHave", resourceCulture)
+                Return ResourceManager.GetString("MustHave", resourceCulture)
             End Get
         End Property
 

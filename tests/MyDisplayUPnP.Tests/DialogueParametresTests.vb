@@ -12,7 +12,7 @@ Public Class DialogueParametresTests
         Nombre.Maximum = "10"
         Dim Choix As ClTreeNodeUPnPServiceActionParametre = Paramètre("Choix", "string")
         Choix.AllowedValue.AddRange({"A", "B"})
-        Choix.IfDefauktValue = True
+        Choix.IfDefaultValue = True
         Choix.DefaultValue = "B"
         Dim Action As New ClTreeNodeUPnPServiceAction With {.Text = "Essai"}
         Action.Nodes.AddRange({Nombre, Paramètre("Décalage", "i1"), Paramètre("Quand", "dateTime"), Paramètre("Actif", "boolean"), Choix, Paramètre("Sortie", "string", False)})

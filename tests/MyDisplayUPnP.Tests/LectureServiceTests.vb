@@ -42,7 +42,7 @@ Public Class LectureServiceTests
         Assert.Equal({"ui4", "string", "dateTime"}, Arguments.Select(Function(a) a.DataType))
         Assert.Equal({"A", "B"}, Arguments(1).AllowedValue)
         Assert.Empty(Arguments(0).AllowedValue)
-        Assert.Equal({True, False, False}, Arguments.Select(Function(a) a.IfDefauktValue))
+        Assert.Equal({True, False, False}, Arguments.Select(Function(a) a.IfDefaultValue))
         Assert.Equal("5", Arguments(0).DefaultValue)
         Assert.Equal({True, False, True}, Arguments.Select(Function(a) a.IfMinMax))
         Assert.Equal({"1", Nothing, Nothing}, Arguments.Select(Function(a) a.Minimum))
