@@ -39,10 +39,9 @@ Public Class ClTreeNodeUPnPService
         Dim XmlNoeudService As XmlNode
 
         ' Recherche du Noeud dans l'arbre (UDN)
-        Dim XmlNodeList = vNServ.XmlDoc.ChildNodes
         ' The UDN element's parent is the device element, so the serviceID search below is limited
         ' to this device's element and what it contains.
-        XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "UDN", vNServ.MyDevice.UniqueDeviceName)
+        XmlNode = RechercherNoeudValeurArbre(vNServ.XmlDoc.ChildNodes, "UDN", vNServ.MyDevice.UniqueDeviceName)
 
         ' Remontée d'un cran
         XmlNoeudService = XmlNode.ParentNode
@@ -62,17 +61,15 @@ Public Class ClTreeNodeUPnPService
         Dim vUrlFile As String
 
         ' Recherche du service
-        XmlNodeList = XmlNoeudService.ChildNodes
         ' The match is the serviceId element itself, so its parent is the service element holding
         ' SCPDURL.
-        XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "serviceID", MyService.Id)
+        XmlNode = RechercherNoeudValeurArbre(XmlNoeudService.ChildNodes, "serviceID", MyService.Id)
 
         ' Remontée d'un cran 
         XmlNoeudService = XmlNode.ParentNode
 
         ' Recherche du lien relatif
-        XmlNodeList = XmlNoeudService.ChildNodes
-        StrRel = RechercherValeurNoeud(XmlNodeList, "SCPDURL")
+        StrRel = RechercherValeurNoeud(XmlNoeudService.ChildNodes, "SCPDURL")
 
         vUrlFile = New Uri(New Uri(vURLBase), StrRel).AbsoluteUri
         '-----------------------------------------------------------------------
@@ -81,14 +78,12 @@ Public Class ClTreeNodeUPnPService
         XmlDoc = ClassGetHTTPFile.URLDownLoadToXml(vUrlFile)
 
         ' Recherche du noeud
-        XmlNodeList = XmlDoc.ChildNodes
         Dim xListeAction As XmlNode
         ' Both lookups start from the downloaded document root and take the first match in
         ' depth-first order.
-        xListeAction = RechercherNoeudArbre(XmlNodeList, "actionList")
-        XmlNodeList = XmlDoc.ChildNodes
+        xListeAction = RechercherNoeudArbre(XmlDoc.ChildNodes, "actionList")
         Dim xStateTable As XmlNode
-        xStateTable = RechercherNoeudArbre(XmlNodeList, "serviceStateTable")
+        xStateTable = RechercherNoeudArbre(XmlDoc.ChildNodes, "serviceStateTable")
 
         ' A service may have no actions, and then no actionList.
         If xListeAction Is Nothing Then Exit Sub
@@ -98,13 +93,11 @@ Public Class ClTreeNodeUPnPService
             ' Creation de la Node consacrée aux Actions
             Dim VAction As New ClTreeNodeUPnPServiceAction
             ' Nom de l'action
-            XmlNodeList = itAction.ChildNodes
-            VAction.Text = RechercherValeurNoeud(XmlNodeList, "name")
+            VAction.Text = RechercherValeurNoeud(itAction.ChildNodes, "name")
             ' Recherche d'une liste de parametres
             Nodes.Add(VAction)
             Dim xArgumentList As XmlNode
-            XmlNodeList = itAction.ChildNodes
-            xArgumentList = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "argumentList")
+            xArgumentList = RechercherNoeud(itAction.ChildNodes, "argumentList")
             ' S'il y a une liste d'Arguments
             If xArgumentList IsNot Nothing Then
                 ' Parcours des Arguments
@@ -112,29 +105,23 @@ Public Class ClTreeNodeUPnPService
                     Dim VParam As New ClTreeNodeUPnPServiceActionParametre
                     VAction.Nodes.Add(VParam)
                     ' Nom du parametre
-                    XmlNodeList = itArgument.ChildNodes
-                    VParam.Text = RechercherValeurNoeud(XmlNodeList, "name")
+                    VParam.Text = RechercherValeurNoeud(itArgument.ChildNodes, "name")
                     ' Determination du sens du parametre
-                    XmlNodeList = itArgument.ChildNodes
                     ' The comparison ignores case. Any other value, or a missing direction, gives
                     ' False.
-                    VParam.SiDirectionIn = (String.Compare(RechercherValeurNoeud(XmlNodeList, "direction"), "in", True) = 0)
+                    VParam.SiDirectionIn = (String.Compare(RechercherValeurNoeud(itArgument.ChildNodes, "direction"), "in", True) = 0)
 
                     ' Determination du type de variable
-                    XmlNodeList = itArgument.ChildNodes
-                    Dim vVariable As String = RechercherValeurNoeud(XmlNodeList, "relatedStateVariable")
-                    XmlNodeList = xStateTable.ChildNodes
+                    Dim vVariable As String = RechercherValeurNoeud(itArgument.ChildNodes, "relatedStateVariable")
                     ' The argument is linked to its state variable by name, ignoring case. The
                     ' match is the name element, so its parent is the stateVariable.
-                    Dim xServVariable As XmlNode = ClTreeNodeUPnPService.RechercherNoeudValeurArbre(XmlNodeList, "name", vVariable)
+                    Dim xServVariable As XmlNode = RechercherNoeudValeurArbre(xStateTable.ChildNodes, "name", vVariable)
                     ' Remonté d'un cran
                     xServVariable = xServVariable.ParentNode
                     ' Récupération des informations du type
-                    XmlNodeList = xServVariable.ChildNodes
-                    VParam.DataType = RechercherValeurNoeud(XmlNodeList, "dataType")
-                    XmlNodeList = xServVariable.ChildNodes
+                    VParam.DataType = RechercherValeurNoeud(xServVariable.ChildNodes, "dataType")
                     Dim xListAllowedValues As XmlNode = _
-                        ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "allowedValueList")
+                        RechercherNoeud(xServVariable.ChildNodes, "allowedValueList")
                     If xListAllowedValues IsNot Nothing Then
                         ' Every child node's text is added in document order, and duplicates are
                         ' kept.
@@ -142,24 +129,20 @@ Public Class ClTreeNodeUPnPService
                             VParam.AllowedValue.Add(itAllowedValue.InnerText)
                         Next
                     End If
-                    XmlNodeList = xServVariable.ChildNodes
-                    Dim xDefaultValue As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "defaultValue")
+                    Dim xDefaultValue As XmlNode = RechercherNoeud(xServVariable.ChildNodes, "defaultValue")
                     If xDefaultValue IsNot Nothing Then
                         VParam.DefaultValue = xDefaultValue.InnerText
                         ' The flag is set whenever the element exists, even if its text is empty.
                         VParam.IfDefaultValue = True
                     End If
-                    XmlNodeList = xServVariable.ChildNodes
                     ' Plage de valeur
-                    Dim xAllowedValueRange As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "allowedValueRange")
+                    Dim xAllowedValueRange As XmlNode = RechercherNoeud(xServVariable.ChildNodes, "allowedValueRange")
                     If xAllowedValueRange IsNot Nothing Then
-                        XmlNodeList = xAllowedValueRange.ChildNodes
-                        Dim xMini As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "minimum")
+                        Dim xMini As XmlNode = RechercherNoeud(xAllowedValueRange.ChildNodes, "minimum")
                         If xMini IsNot Nothing Then
                             VParam.Minimum = xMini.InnerText
                         End If
-                        XmlNodeList = xAllowedValueRange.ChildNodes
-                        Dim xMaxi As XmlNode = ClTreeNodeUPnPService.RechercherNoeud(XmlNodeList, "maximum")
+                        Dim xMaxi As XmlNode = RechercherNoeud(xAllowedValueRange.ChildNodes, "maximum")
                         If xMaxi IsNot Nothing Then
                             VParam.Maximum = xMaxi.InnerText
                         End If
@@ -233,8 +216,7 @@ Public Class ClTreeNodeUPnPService
             ' Tests des noeuds enfant
             Dim Vnode As XmlNode
             ' A node is tested before its descendants, so the search is depth-first preorder.
-            Dim XmlNodeList As XmlNodeList = itNode.ChildNodes
-            Vnode = RechercherNoeudValeurArbre(XmlNodeList, vNomNoeud, vValeur)
+            Vnode = RechercherNoeudValeurArbre(itNode.ChildNodes, vNomNoeud, vValeur)
             If Vnode IsNot Nothing Then Return Vnode
 
         Next 'For Each itNode As XmlNode In vXmlNodeList
@@ -257,8 +239,7 @@ Public Class ClTreeNodeUPnPService
             ' Tests des noeuds enfant
             Dim Vnode As XmlNode
             ' Searches depth-first preorder, matching the name while ignoring case.
-            Dim XmlNodeList As XmlNodeList = itNode.ChildNodes
-            Vnode = RechercherNoeudArbre(XmlNodeList, vNomNoeud)
+            Vnode = RechercherNoeudArbre(itNode.ChildNodes, vNomNoeud)
             If Vnode IsNot Nothing Then Return Vnode
 
         Next 'For Each itNode As XmlNode In vXmlNodeList

@@ -252,8 +252,6 @@ Public Class FrmGetInParameter
         If ConversionOK Then
             TabParametre = Params
             DialogResult = DialogResult.OK
-        Else
-
         End If
     End Sub
     Private Sub BtnAnnuler_Click(sender As Object, e As EventArgs) Handles BtnAnnuler.Click

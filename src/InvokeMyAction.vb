@@ -27,9 +27,8 @@ Public Class InvokeMyAction
     ''' </summary>
     Public Sub InvokeAction()
 
-        Dim MyResult As Object
         Try
-            MyResult = MyService.InvokeAction(Action, ParamIn, ParamOut)
+            MyService.InvokeAction(Action, ParamIn, ParamOut)
             MyCtrl.Invoke(New MySubDelegateEventInvokeMyAction(AddressOf MyCtrl.RaiseEventArgsFinInvokeAction), New Object() {Me})
         Catch ex As System.Exception
             ' A failure only shows a message, and no completion is raised for that call; the

@@ -133,8 +133,8 @@ Partial Public Class UCUPnPDNLA
             ' childCount.
             ParamIn(1) = "BrowseMetadata"
             ParamIn(2) = "*"
-            ParamIn(3) = Convert.ToInt32(0)
-            ParamIn(4) = Convert.ToInt32(1)
+            ParamIn(3) = 0
+            ParamIn(4) = 1
             ParamIn(5) = ""
 
             Dim NodeRacine As ClTreeNodeDLNA = GetNodeRacine(nodeParent)
@@ -161,7 +161,7 @@ Partial Public Class UCUPnPDNLA
                 ParamIn(0) = vId
                 ParamIn(1) = "BrowseDirectChildren"
                 ParamIn(2) = vFiltre
-                ParamIn(3) = Convert.ToInt32(0)
+                ParamIn(3) = 0
                 ' All children are requested in one call. A childCount of 0 sends RequestedCount
                 ' 0, which ContentDirectory treats as no limit.
                 ParamIn(4) = Convert.ToInt32(Childcount)
@@ -180,7 +180,6 @@ Partial Public Class UCUPnPDNLA
                         Case "container"
                             Dim NodeDLNAContainer As New ClTreeNodeDLNAContainer(noeud)
                             nodeParent.Nodes.Add(NodeDLNAContainer)
-                            Continue For
                         Case "item"
                             Dim NodeDLNAItem As New ClTreeNodeDLNAItem(noeud)
                             nodeParent.Nodes.Add(NodeDLNAItem)
@@ -212,8 +211,8 @@ Partial Public Class UCUPnPDNLA
             ParamIn(0) = vId
             ParamIn(1) = "BrowseMetadata"
             ParamIn(2) = vFiltre
-            ParamIn(3) = Convert.ToInt32(0)
-            ParamIn(4) = Convert.ToInt32(1)
+            ParamIn(3) = 0
+            ParamIn(4) = 1
             ParamIn(5) = ""
 
             Dim NodeRacine As ClTreeNodeDLNA = GetNodeRacine(nodeParent)
@@ -228,7 +227,6 @@ Partial Public Class UCUPnPDNLA
                 Select Case noeud.Name
                     Case "item"
                         nodeParent.GetUrl(noeud)
-                        Continue For
                 End Select
             Next noeud
 

@@ -63,7 +63,6 @@ Public Class UCUPnPDisplay
 
     Sub ThreadProc()
         Dim FinderUPnP As New UPnPDeviceFinder
-        Dim Réponse As UPnPDevice = Nothing
         Dim MyDelegate As MySubDelegateEventFinThread
         Try
             ' Runs on this STA thread because the UPnP COM objects are created here. The search
@@ -126,10 +125,9 @@ Public Class UCUPnPDisplay
                     End If
                 End If
             ElseIf TypeOf (Noeud) Is ClTreeNodeUPnPService Then
-                Dim ClTreeNodeUPnPServicenode As ClTreeNodeUPnPService = CType(Noeud, ClTreeNodeUPnPService)
                 ' Indexes 0 to 4 follow the key order set on ImgLstIconTvwUPnP.
-                ClTreeNodeUPnPServicenode.ImageIndex = 1
-                ClTreeNodeUPnPServicenode.SelectedImageIndex = 1
+                Noeud.ImageIndex = 1
+                Noeud.SelectedImageIndex = 1
             ElseIf TypeOf (Noeud) Is ClTreeNodeUPnPServiceAction Then
                 Noeud.ImageIndex = 2
                 Noeud.SelectedImageIndex = 2
@@ -152,7 +150,6 @@ Public Class UCUPnPDisplay
         Handles ExécuterLactionToolStripMenuItem.Click
         If TypeOf (TvwUPnP.SelectedNode) Is ClTreeNodeUPnPServiceAction Then
             Dim FormInputVar As New FrmGetInParameter
-            Dim Test As New Object
             FormInputVar.NodeAction = CType(TvwUPnP.SelectedNode, ClTreeNodeUPnPServiceAction)
 
             If FormInputVar.ShowDialog() = DialogResult.OK Then
